@@ -1,0 +1,3 @@
+Public Class FrmLicenseInfo
+
+End Class
