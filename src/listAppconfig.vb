@@ -9,7 +9,7 @@ Public Class listAppconfig
     Private Function CheckInternet() As Boolean
         Try
             Dim ping As New System.Net.NetworkInformation.Ping()
-            Dim reply = ping.Send("8.8.8.8", 2000) ' Google DNS
+            Dim reply = ping.Send(Configuration.ConfigurationManager.AppSettings("InternetCheckHost"), 2000)
             If reply.Status = Net.NetworkInformation.IPStatus.Success Then
                 Return True
             End If

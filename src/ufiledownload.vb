@@ -117,11 +117,11 @@ Public Class ufiledownload
                 Dim shortcutFileName As String = shortcut.Name
                 Dim shortcutFilePath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\" & shortcutFileName
                 ' Delete the shortcut file
-                If shortcutFileName.Substring(0, 4) = "Telviro" Then
+                If shortcutFileName.StartsWith("Telviro") Then
                     If File.Exists(shortcutFilePath) Then
                         File.Delete(shortcutFilePath)
                     End If
-                ElseIf shortcutFileName.Substring(0, 4) = "Telviro" Then
+                ElseIf shortcutFileName.StartsWith("Telviro") Then
                     If File.Exists(shortcutFilePath) Then
                         File.Delete(shortcutFilePath)
                     End If
