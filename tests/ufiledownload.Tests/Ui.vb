@@ -6,29 +6,44 @@ Imports System.Threading
 
 ''' <summary>
 ''' Runs a test as the program's own UI thread would: an STA thread with a Windows Forms
-''' synchronization context, its own My.Forms default instances, and a fresh working folder.
+''' synchronization context, its My.Forms default instances, and a fresh working folder.
 ''' </summary>
 Friend Module Ui
     Public ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs"))
     Public ReadOnly Desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+    Private ReadOnly work As New Concurrent.BlockingCollection(Of Action)
+    Private uiThread As Thread
 
-    ''' <summary>Runs body on a new UI thread in a new empty working folder, which it returns to body.</summary>
+    ''' <summary>
+    ''' Runs body on the one UI thread (Mono's Windows Forms posts to the first thread that used it)
+    ''' in a new empty working folder, which it hands to body.
+    ''' </summary>
     Public Sub Run(body As Action(Of String))
+        If uiThread Is Nothing Then
+            uiThread = New Thread(Sub()
+                                      SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                      For Each item In work.GetConsumingEnumerable()
+                                          item()
+                                      Next
+                                  End Sub) With {.IsBackground = True}
+            uiThread.SetApartmentState(ApartmentState.STA)
+            uiThread.Start()
+        End If
         Dim folder = Path.Combine(Path.GetTempPath(), "ufiledownload-test-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Environment.CurrentDirectory = folder
         Dim failure As Exception = Nothing
-        Dim thread As New Thread(Sub()
-                                     Try
-                                         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                         body(folder)
-                                     Catch ex As Exception
-                                         failure = ex
-                                     End Try
-                                 End Sub)
-        thread.SetApartmentState(ApartmentState.STA)
-        thread.Start()
-        thread.Join()
+        Using done As New ManualResetEventSlim()
+            work.Add(Sub()
+                         Try
+                             body(folder)
+                         Catch ex As Exception
+                             failure = ex
+                         End Try
+                         done.Set()
+                     End Sub)
+            done.Wait()
+        End Using
         If failure IsNot Nothing Then Throw New TargetInvocationException(failure)
     End Sub
 
