@@ -74,4 +74,9 @@ Friend Module Ui
         End Using
         Return texts
     End Function
+
+    ''' <summary>Raises a control's event as a user would, through its protected On&lt;name&gt; method.</summary>
+    Public Sub Raise(control As Control, eventName As String, args As EventArgs)
+        GetType(Control).GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {args})
+    End Sub
 End Module
