@@ -58,8 +58,11 @@ Friend Module Ui
         Return True
     End Function
 
-    ''' <summary>Runs body while a timer reads the text of each message box that opens and closes it.</summary>
-    Public Function AnswerMessageBoxes(body As Action) As List(Of String)
+    ''' <summary>
+    ''' Runs show while a timer reads the text of each message box that opens and closes it, then
+    ''' pumps until at least one has come; returns their texts.
+    ''' </summary>
+    Public Function AnswerMessageBoxes(show As Action) As List(Of String)
         Dim texts As New List(Of String)
         Dim textField = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         Using timer As New Windows.Forms.Timer With {.Interval = 50}
@@ -70,7 +73,8 @@ Friend Module Ui
                                        Next
                                    End Sub
             timer.Start()
-            body()
+            show()
+            PumpUntil(Function() texts.Count > 0)
         End Using
         Return texts
     End Function
