@@ -69,14 +69,7 @@ Module FtpServer
                             Else
                                 writer.WriteLine("550 No such folder")
                             End If
-                        Case "CDUP"
-                            current = Resolve(current, "..")
-                            writer.WriteLine("250 OK")
-                        Case "TYPE", "OPTS", "MODE", "STRU"
-                            writer.WriteLine("200 OK")
-                        Case "SYST"
-                            writer.WriteLine("215 Windows_NT")
-                        Case "NOOP"
+                        Case "TYPE", "OPTS"
                             writer.WriteLine("200 OK")
                         Case "PASV"
                             If passive IsNot Nothing Then passive.Stop()
@@ -103,15 +96,14 @@ Module FtpServer
                                 SendData(writer, passive, data)
                                 passive = Nothing
                             End If
-                        Case "LIST", "NLST"
-                            ' A leading option such as -a (sent by some clients) is not a path.
-                            Dim target = Resolve(current, If(argument.StartsWith("-"), "", argument))
+                        Case "LIST"
+                            Dim target = Resolve(current, argument)
                             If target Is Nothing OrElse Not Directory.Exists(LocalPath(target)) Then
                                 writer.WriteLine("550 No such folder")
                             ElseIf passive Is Nothing Then
                                 writer.WriteLine("425 Use PASV first")
                             Else
-                                SendData(writer, passive, Encoding.UTF8.GetBytes(Listing(LocalPath(target), command = "NLST")))
+                                SendData(writer, passive, Encoding.UTF8.GetBytes(Listing(LocalPath(target))))
                                 passive = Nothing
                             End If
                         Case "QUIT"
@@ -138,13 +130,9 @@ Module FtpServer
     End Sub
 
     ''' <summary>The folder's entries, one per line: "MM-dd-yy  hh:mmtt" then "&lt;DIR&gt;" or the size, then the name.</summary>
-    Private Function Listing(folder As String, namesOnly As Boolean) As String
+    Private Function Listing(folder As String) As String
         Dim text As New StringBuilder()
         For Each entry In New DirectoryInfo(folder).GetFileSystemInfos().OrderBy(Function(info) info.Name, StringComparer.Ordinal)
-            If namesOnly Then
-                text.Append(entry.Name & vbCrLf)
-                Continue For
-            End If
             Dim stamp = entry.LastWriteTime.ToString("MM-dd-yy  hh:mmtt", CultureInfo.InvariantCulture)
             Dim sizeColumn = If(TypeOf entry Is DirectoryInfo, "<DIR>".PadRight(14), CType(entry, FileInfo).Length.ToString().PadLeft(20))
             text.Append(stamp & "       " & sizeColumn & " " & entry.Name & vbCrLf)
