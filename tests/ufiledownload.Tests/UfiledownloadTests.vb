@@ -31,6 +31,7 @@ Public Class UfiledownloadTests
         Dim newShortcut = Path.Combine(Ui.Desktop, "Telviro.lnk")
         File.WriteAllText(oldShortcut, "")
         File.WriteAllText(otherShortcut, "")
+        File.Delete(newShortcut)
         Try
             Ui.Run(Sub(folder)
                        Dim form = Global.ufiledownload.My.MyProject.Forms.ufiledownload
