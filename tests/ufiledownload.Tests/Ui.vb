@@ -13,6 +13,15 @@ Friend Module Ui
     Public ReadOnly Desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
     Private ReadOnly work As New Concurrent.BlockingCollection(Of Action)
     Private uiThread As Thread
+    Private ReadOnly uiEnded As New ManualResetEvent(False)
+    Private uiFailure As Exception
+
+    ''' <summary>
+    ''' libgdiplus opens the display and closes it again before Windows Forms opens its own; when that
+    ''' was the only client, Xvfb resets itself and drops the connection that Windows Forms opens during
+    ''' the reset. The tests hold a connection of their own open, so the display never resets under them.
+    ''' </summary>
+    Private Declare Function XOpenDisplay Lib "libX11" (name As IntPtr) As IntPtr
 
     ''' <summary>
     ''' Runs body on the one UI thread (Mono's Windows Forms posts to the first thread that used it)
@@ -20,11 +29,18 @@ Friend Module Ui
     ''' </summary>
     Public Sub Run(body As Action(Of String))
         If uiThread Is Nothing Then
+            XOpenDisplay(IntPtr.Zero)
             uiThread = New Thread(Sub()
-                                      SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                      For Each item In work.GetConsumingEnumerable()
-                                          item()
-                                      Next
+                                      Try
+                                          SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                          For Each item In work.GetConsumingEnumerable()
+                                              item()
+                                          Next
+                                      Catch ex As Exception
+                                          uiFailure = ex
+                                      Finally
+                                          uiEnded.Set()
+                                      End Try
                                   End Sub) With {.IsBackground = True}
             uiThread.SetApartmentState(ApartmentState.STA)
             uiThread.Start()
@@ -42,7 +58,12 @@ Friend Module Ui
                          End Try
                          done.Set()
                      End Sub)
-            done.Wait()
+            Select Case WaitHandle.WaitAny({done.WaitHandle, uiEnded}, TimeSpan.FromMinutes(1))
+                Case 1
+                    Throw New InvalidOperationException("The UI thread ended before the test could run on it.", uiFailure)
+                Case WaitHandle.WaitTimeout
+                    Throw New TimeoutException("The test did not end on the UI thread within a minute.")
+            End Select
         End Using
         If failure IsNot Nothing Then Throw New TargetInvocationException(failure)
     End Sub
