@@ -42,7 +42,7 @@ Module Security_Cryptography
 
         Dim fullpath As String = Path.Combine(folderPath, filename)
 
-        Using sw As New StreamWriter(fullpath)
+        Using sw As New StreamWriter(fullpath, True)
             sw.WriteLine(value)
         End Using
     End Sub

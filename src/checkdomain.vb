@@ -87,8 +87,14 @@ Public Class checkdomain
         Else
 
             Dim jsonsstring = e.Result.ToString
-            ' Expects a JSON array and reads only its first object.
-            Dim jservice As JArray = JArray.Parse(jsonsstring)
+            ' Expects a JSON array and reads only its first object. An error text is not one, and
+            ' leaves the settings as they are, as a failed worker does.
+            Dim jservice As JArray
+            Try
+                jservice = JArray.Parse(jsonsstring)
+            Catch ex As JsonReaderException
+                Return
+            End Try
 
             Dim jServices As JObject = CType(jservice(0), JObject)
             Dim sqlport As String = jServices("sqlport").ToString

@@ -12,18 +12,20 @@ Public Class downloaddb
 
 
     ''' <summary>
-    ''' Overwrites the FTP fields in mvariable with fixed values, so settings loaded by checkdomain
-    ''' are not used here.
+    ''' Overwrites the FTP fields in mvariable with the CacheFtp settings of the config file, so
+    ''' settings loaded by checkdomain are not used here. A failure is shown in lblvalue.
     ''' </summary>
     Public Sub DownloadFileFromFTP(ByVal filename As String, ByVal disklocal As String)
-        mvariable.ftpstrip = "files-host.example"
+        mvariable.ftpstrip = System.Configuration.ConfigurationManager.AppSettings("CacheFtpHost")
         mvariable.ftpstrport = 21
-        mvariable.ftpstruser = "ftpuser"
-        mvariable.ftpstrpass = "YOUR_FTP_PASSWORD"
+        mvariable.ftpstruser = System.Configuration.ConfigurationManager.AppSettings("CacheFtpUser")
+        mvariable.ftpstrpass = System.Configuration.ConfigurationManager.AppSettings("CacheFtpPassword")
         ' Example: filename "shop" gives "/Caches/shop.zip".
         Dim path = "/" & "Caches" & "/" & filename & ".zip"
         Dim uri As New Uri("ftp://" & mvariable.ftpstrip & ":" & mvariable.ftpstrport & path)
 
+        Dim writer As IO.FileStream = Nothing
+        Dim Response As Net.FtpWebResponse = Nothing
         Try
             ' Get the total size of the file
             Dim sizeRequest As FtpWebRequest = FtpWebRequest.Create(uri)
@@ -41,12 +43,12 @@ Public Class downloaddb
 
             ' Now, download the file
             Dim savepath As String = disklocal + "\" + DateTime.Now.ToString("ddMMyyy_HHmmss_") + filename + ".zip"
-            Dim request As Net.FtpWebRequest = Net.FtpWebRequest.Create("ftp://" & mvariable.ftpstrip & ":" & mvariable.ftpstrport & "/" & path)
+            Dim request As Net.FtpWebRequest = Net.FtpWebRequest.Create("ftp://" & mvariable.ftpstrip & ":" & mvariable.ftpstrport & path)
             request.Credentials = New Net.NetworkCredential(mvariable.ftpstruser, mvariable.ftpstrpass)
             request.Method = Net.WebRequestMethods.Ftp.DownloadFile
-            Dim Response As Net.FtpWebResponse = request.GetResponse
+            Response = request.GetResponse
             Dim reader As IO.Stream = Response.GetResponseStream
-            Dim writer As New IO.FileStream(savepath, IO.FileMode.Create)
+            writer = New IO.FileStream(savepath, IO.FileMode.Create)
             Dim buffer(1023) As Byte
             Dim bytesRead As Integer
 
@@ -84,6 +86,13 @@ Public Class downloaddb
             reader.Close()
             Response.Close()
         Catch ex As Exception
+            ' Closing the response closes its stream too; a partly written zip is removed.
+            If writer IsNot Nothing Then
+                writer.Close()
+                IO.File.Delete(writer.Name)
+            End If
+            If Response IsNot Nothing Then Response.Close()
+            ufiledownloaddb.lblvalue.Text = "Error: " & ex.Message
         End Try
 
 

@@ -22,7 +22,6 @@ Public Class ufiledownload
                     proc.CloseMainWindow()
                     proc.Kill()
                 Next
-                Exit For
             End If
         Next
     End Sub
@@ -78,7 +77,7 @@ Public Class ufiledownload
             client.Credentials = New NetworkCredential(mvariable.ftpstruser, mvariable.ftpstrpass)
             Try
                 Dim contents As Byte() = client.DownloadData("ftp://" & mvariable.ftpstrip & ":" & mvariable.ftpstrport & "/uposlab/readmeversoin.txt")
-                Dim docsd As String = System.Text.Encoding.UTF8.GetString(contents)
+                Dim docsd As String = System.Text.Encoding.UTF8.GetString(contents).Trim(ChrW(&HFEFF), ControlChars.Cr, ControlChars.Lf)
                 Dim Myver As String = ""
                 If System.IO.File.Exists(IO.Path.Combine(mvariable.DRICTORY, "Telviro.exe")) Then
                     Dim eccit As FileVersionInfo = FileVersionInfo.GetVersionInfo(exePath)
@@ -295,8 +294,9 @@ Public Class ufiledownload
         ftpRequest.Method = WebRequestMethods.Ftp.ListDirectoryDetails
         ftpRequest.Credentials = New NetworkCredential(ftpUsername, ftpPassword)
 
+        Dim ftpResponse As FtpWebResponse = Nothing
         Try
-            Dim ftpResponse As FtpWebResponse = DirectCast(ftpRequest.GetResponse(), FtpWebResponse)
+            ftpResponse = DirectCast(ftpRequest.GetResponse(), FtpWebResponse)
             Dim ftpStream As Stream = ftpResponse.GetResponseStream()
             Dim reader As StreamReader = New StreamReader(ftpStream)
 
@@ -333,11 +333,15 @@ Public Class ufiledownload
             ftpResponse.Close()
             reader.Close()
         Catch ex As Exception
+            If ftpResponse IsNot Nothing Then ftpResponse.Close()
+            ' Without the full list the update would install only part of it, so it is cancelled.
+            cancelboolean = True
             MessageBox.Show("Error: " & ex.Message)
         End Try
+        Dim parentfolder As String = lbldiv.Text
         For Each item As ListViewItem In ListView2.Items
             If item.SubItems(1).Text = "<DIR>" Then
-                lbldiv.Text = item.SubItems(0).Text
+                lbldiv.Text = If(parentfolder = "", "", parentfolder & "/") & item.SubItems(0).Text
                 downloadfile()
             End If
         Next
@@ -365,7 +369,7 @@ Public Class ufiledownload
         End If
 
         Dim localFilePath As String = mvariable.DRICTORY & folderfile & "\" & filename
-        Dim ftpRequest As FtpWebRequest = DirectCast(WebRequest.Create("ftp://" & mvariable.ftpstrip & ":" & mvariable.ftpstrport & "/" & ftpserverfolder), FtpWebRequest)
+        Dim ftpRequest As FtpWebRequest = DirectCast(WebRequest.Create("ftp://" & mvariable.ftpstrip & ":" & mvariable.ftpstrport & ftpserverfolder), FtpWebRequest)
         ftpRequest.Credentials = New NetworkCredential(mvariable.ftpstruser, mvariable.ftpstrpass)
         ftpRequest.Method = WebRequestMethods.Ftp.DownloadFile
 

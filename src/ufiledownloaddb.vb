@@ -16,18 +16,19 @@ Public Class ufiledownloaddb
             Application.DoEvents()
             Dim subkeys As String = "Software\ufiledownloaddb"
             Dim keyname As String = "ufiledownloaddb"
-            Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(subkeys)
-            If key IsNot Nothing Then
-                Dim value As String = CStr(key.GetValue(keyname))
-                ' Stored as "file name,folder,time" in that order, so none of the three may
-                ' contain a comma. If the value is absent or has fewer parts, the exception lands
-                ' in the empty Catch and the remaining fields keep their designer defaults.
-                Dim splitvalue As String() = value.Substring(0).Split(","c)
-                txtdb.Text = splitvalue(0)
-                lblpath.Text = splitvalue(1)
-                TextBox1.Text = splitvalue(2)
-                lbltime1.Text = splitvalue(2)
-            End If
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(subkeys)
+                If key IsNot Nothing Then
+                    Dim value As String = CStr(key.GetValue(keyname))
+                    ' Stored as "file name,folder,time" in that order, so none of the three may
+                    ' contain a comma. If the value is absent or has fewer parts, the exception lands
+                    ' in the empty Catch and the remaining fields keep their designer defaults.
+                    Dim splitvalue As String() = value.Substring(0).Split(","c)
+                    txtdb.Text = splitvalue(0)
+                    lblpath.Text = splitvalue(1)
+                    TextBox1.Text = splitvalue(2)
+                    lbltime1.Text = splitvalue(2)
+                End If
+            End Using
         Catch ex As Exception
 
         End Try
@@ -39,9 +40,10 @@ Public Class ufiledownloaddb
     Private Sub btncancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btncancel.Click
         Dim subkeys As String = "Software\ufiledownloaddb"
         Dim keyname As String = "ufiledownloaddb"
-        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(subkeys)
-        ' Must keep the same order and separator that the Load handler splits on.
-        key.SetValue(keyname, txtdb.Text & "," & lblpath.Text & "," & lbltime1.Text)
+        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(subkeys)
+            ' Must keep the same order and separator that the Load handler splits on.
+            key.SetValue(keyname, txtdb.Text & "," & lblpath.Text & "," & lbltime1.Text)
+        End Using
         TextBox1.Hide()
     End Sub
 

@@ -9,8 +9,16 @@ Public Class UfiledownloadTests
         Ui.Run(Sub(folder)
                    File.WriteAllText(Path.Combine(folder, "Newtonsoft.Json.dll"), "kept")
                    File.Copy(Path.Combine(Uposlab, "Telviro.exe"), Path.Combine(folder, "Telviro.exe"))
+                   ' Two of the POS apps are running: both must be stopped so their files can be replaced.
+                   Dim names = {"Uposcsr", "usvres"}
+                   Dim running = names.Select(Function(name)
+                                                   File.Copy("/bin/sleep", Path.Combine(folder, name))
+                                                   Return Process.Start(Path.Combine(folder, name), "60")
+                                               End Function).ToList()
+                   Assert.True(Ui.PumpUntil(Function() names.All(Function(name) Process.GetProcessesByName(name).Any())))
                    Dim form = Global.ufiledownload.My.MyProject.Forms.ufiledownload
                    form.Show()
+                   Assert.All(running, Sub(app) Assert.True(app.WaitForExit(5000)))
                    Assert.True(Ui.PumpUntil(Function() form.btncancel.Text = "OK"), form.LabelX1.Text)
                    Assert.Equal("Your App is last version.", form.LabelX1.Text)
                    Assert.Equal("Data Source=files-host.example,1433;Initial Catalog=uposdb;User Id=sa;Password=YOUR_SQL_PASSWORD;", mvariable.STRUPOSSERVER)
@@ -42,9 +50,9 @@ Public Class UfiledownloadTests
 
                        Dim rows = form.ListView1.Items.Cast(Of ListViewItem)().Select(Function(item) item.Text & "|" & item.SubItems(1).Text & "|" & item.SubItems(2).Text)
                        Dim telviroKb = CLng(New FileInfo(Path.Combine(Uposlab, "Telviro.exe")).Length / 1024)
-                       Assert.Equal({"Newtonsoft.Json.dll|0|", "Telviro.exe|" & telviroKb & "|", "readmeversoin.txt|0|", "update.exe|0|", "report.txt|0|Reports"}, rows)
+                       Assert.Equal({"Newtonsoft.Json.dll|0|", "Telviro.exe|" & telviroKb & "|", "readmeversoin.txt|0|", "update.exe|0|", "report.txt|0|Reports", "sales.txt|0|Reports/Monthly"}, rows)
                        ' Newtonsoft.Json.dll is fetched at load; Telviro2.exe is already renamed to Telviro.exe.
-                       For Each pair In {({"Newtonsoft.Json.dll", "Newtonsoft.Json.dll"}), ({"Telviro.exe", "Telviro.exe"}), ({"update.exe", "update2.exe"}), ({"readmeversoin.txt", "readmeversoin.txt"}), ({Path.Combine("Reports", "report.txt"), Path.Combine("Reports", "report.txt")})}
+                       For Each pair In {({"Newtonsoft.Json.dll", "Newtonsoft.Json.dll"}), ({"Telviro.exe", "Telviro.exe"}), ({"update.exe", "update2.exe"}), ({"readmeversoin.txt", "readmeversoin.txt"}), ({Path.Combine("Reports", "report.txt"), Path.Combine("Reports", "report.txt")}), ({Path.Combine("Reports", "Monthly", "sales.txt"), Path.Combine("Reports", "Monthly", "sales.txt")})}
                            Assert.Equal(File.ReadAllBytes(Path.Combine(Uposlab, pair(0))), File.ReadAllBytes(Path.Combine(folder, pair(1))))
                        Next
                        Assert.Equal(100, form.prgbar.Value)

@@ -42,18 +42,21 @@ Public Class UfiledownloaddbTests
                    Assert.Equal(File.ReadAllBytes(Path.Combine(Caches, "Itm2023.zip")), File.ReadAllBytes(saved(0)))
                    Assert.Equal("0.0 to 0.0Mb", form.lblvalue.Text)
                    Assert.Equal(0, form.prgbar.Value)
+                   ' The account comes from the CacheFtp settings of the config file.
+                   Assert.Equal("YOUR_FTP_USER", Global.ufiledownload.mvariable.ftpstruser)
                    form.Close()
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub ANameTheServerLacksWritesNoFileAndKeepsTicking()
+    Public Sub ANameTheServerLacksWritesNoFileShowsTheErrorAndKeepsTicking()
         Ui.Run(Sub(folder)
                    Dim form = OpenScheduled("NoSuchCache", folder)
                    Dim setTime = form.lbltime1.Text
                    Assert.True(Ui.PumpUntil(Function() form.lblTimeNow.Text = setTime))
                    Assert.True(form.Timer1.Enabled)
                    Assert.Empty(Directory.GetFiles(folder))
+                   Assert.StartsWith("Error: ", form.lblvalue.Text)
                    form.Close()
                End Sub)
     End Sub
