@@ -20,7 +20,12 @@ Public Class ufiledownload
             If processes.Length > 0 Then
                 For Each proc As Process In processes
                     proc.CloseMainWindow()
-                    proc.Kill()
+                    ' Kill fails when the app has already closed, or is closing, on the request above.
+                    Try
+                        proc.Kill()
+                    Catch ex As InvalidOperationException
+                    Catch ex As Win32Exception
+                    End Try
                 Next
             End If
         Next
