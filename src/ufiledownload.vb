@@ -141,6 +141,8 @@ Public Class ufiledownload
         sumsizefile = 0
         ListView1.Items.Clear()
         downloadfile()
+        ' A failed listing cancels the update before any file is written.
+        If cancelboolean = True Then Return
         For Each item As ListViewItem In ListView1.Items
             If item.SubItems(2).Text = "" Then
 
@@ -339,9 +341,11 @@ Public Class ufiledownload
             reader.Close()
         Catch ex As Exception
             If ftpResponse IsNot Nothing Then ftpResponse.Close()
-            ' Without the full list the update would install only part of it, so it is cancelled.
+            ' Without the full list the update would install only part of it, so it is cancelled;
+            ' ListView2 still holds the parent's folders, which would be walked again without end.
             cancelboolean = True
             MessageBox.Show("Error: " & ex.Message)
+            Return
         End Try
         Dim parentfolder As String = lbldiv.Text
         For Each item As ListViewItem In ListView2.Items
@@ -385,42 +389,45 @@ Public Class ufiledownload
         Dim buffer(1023) As Byte
         Dim bytesRead As Integer
 
-        Do
-            If cancelboolean = True Then
-                Exit Do
-            End If
-            bytesRead = ftpStream.Read(buffer, 0, buffer.Length)
-            If bytesRead > 0 Then
-                outStream.Write(buffer, 0, bytesRead)
-                icount += bytesRead
-
-                prgbar.Value = String.Format("{0}", icount * 100 / ftpsize)
-                prgbar.Text = prgbar.Value & "%"
-                Dim dblSumMb As Double = (ftpsize / 1000 ^ 2)
-                Dim strSumMb As String
-                If Math.Floor(ftpsize / 1000 ^ 2) <> (ftpsize / 1000 ^ 2) Then
-                    strSumMb = dblSumMb.ToString("N1")
-                Else
-                    strSumMb = dblSumMb.ToString("N0")
+        ' The file and the connection are closed even when a read or write fails.
+        Try
+            Do
+                If cancelboolean = True Then
+                    Exit Do
                 End If
-                Dim toatlsize1 As String = strSumMb
-                Dim dblSumMb1 As Double = (icount / 1000 ^ 2)
-                Dim strSumMb1 As String
-                If Math.Floor(icount / 1000 ^ 2) <> (icount / 1000 ^ 2) Then
-                    strSumMb1 = dblSumMb1.ToString("N1")
-                Else
-                    strSumMb1 = dblSumMb1.ToString("N0")
+                bytesRead = ftpStream.Read(buffer, 0, buffer.Length)
+                If bytesRead > 0 Then
+                    outStream.Write(buffer, 0, bytesRead)
+                    icount += bytesRead
+
+                    prgbar.Value = String.Format("{0}", icount * 100 / ftpsize)
+                    prgbar.Text = prgbar.Value & "%"
+                    Dim dblSumMb As Double = (ftpsize / 1000 ^ 2)
+                    Dim strSumMb As String
+                    If Math.Floor(ftpsize / 1000 ^ 2) <> (ftpsize / 1000 ^ 2) Then
+                        strSumMb = dblSumMb.ToString("N1")
+                    Else
+                        strSumMb = dblSumMb.ToString("N0")
+                    End If
+                    Dim toatlsize1 As String = strSumMb
+                    Dim dblSumMb1 As Double = (icount / 1000 ^ 2)
+                    Dim strSumMb1 As String
+                    If Math.Floor(icount / 1000 ^ 2) <> (icount / 1000 ^ 2) Then
+                        strSumMb1 = dblSumMb1.ToString("N1")
+                    Else
+                        strSumMb1 = dblSumMb1.ToString("N0")
+                    End If
+                    Dim toatlsize As String = strSumMb1
+                    lblvalue.Text = toatlsize & " to " & toatlsize1 & "Mb"
+                    Application.DoEvents()
                 End If
-                Dim toatlsize As String = strSumMb1
-                lblvalue.Text = toatlsize & " to " & toatlsize1 & "Mb"
-                Application.DoEvents()
-            End If
-        Loop While bytesRead > 0
+            Loop While bytesRead > 0
+        Finally
+            outStream.Close()
+            ftpStream.Close()
 
-        outStream.Close()
-        ftpStream.Close()
-
-        ftpResponse.Close()
+            ftpResponse.Close()
+        End Try
     End Sub
     Private Sub btncancel_Click(sender As Object, e As EventArgs) Handles btncancel.Click
         cancelboolean = True

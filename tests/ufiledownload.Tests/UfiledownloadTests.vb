@@ -68,4 +68,24 @@ Public Class UfiledownloadTests
             File.Delete(newShortcut)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AFolderThatCannotBeListedCancelsTheUpdateBeforeAnyFileIsWritten()
+        ' "#" ends the path of an FTP address, so the server is asked for a folder it does not have.
+        Dim unlisted = Path.Combine(Uposlab, "Reports", "Monthly", "C#")
+        Directory.CreateDirectory(unlisted)
+        Try
+            Ui.Run(Sub(folder)
+                       File.WriteAllText(Path.Combine(folder, "Newtonsoft.Json.dll"), "kept")
+                       Dim form = Global.ufiledownload.My.MyProject.Forms.ufiledownload
+                       Dim boxes = Ui.AnswerMessageBoxes(AddressOf form.Show)
+                       Assert.StartsWith("Error: ", boxes.Single())
+                       Assert.StartsWith("the new last build 1.0.0.0 of Telviro is available.", form.LabelX1.Text)
+                       Assert.Equal({Path.Combine(folder, "Newtonsoft.Json.dll")}, Directory.GetFileSystemEntries(folder))
+                       form.Close()
+                   End Sub)
+        Finally
+            Directory.Delete(unlisted)
+        End Try
+    End Sub
 End Class
