@@ -321,7 +321,7 @@ Public Class ufiledownload
                         ListView2.Items.Add(lvi)
                     Else
                         Dim fileSize As Long = 0
-                        If Long.TryParse(parts(parts.Length - 2), fileSize) Then
+                        If Long.TryParse(parts(2), fileSize) Then
                             Dim fileSizeInKB As Long = CLng(fileSize / 1024)
                             sumsizefile = sumsizefile + fileSize
                             Dim lvi As New ListViewItem(itemName)
