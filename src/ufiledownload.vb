@@ -389,7 +389,9 @@ Public Class ufiledownload
         Dim buffer(1023) As Byte
         Dim bytesRead As Integer
 
-        ' The file and the connection are closed even when a read or write fails.
+        ' The file and the connection are closed even when a read or write fails. A file cut short by
+        ' that or by a cancel is removed: the next update fetches only the files that are missing.
+        Dim finished As Boolean = False
         Try
             Do
                 If cancelboolean = True Then
@@ -422,11 +424,13 @@ Public Class ufiledownload
                     Application.DoEvents()
                 End If
             Loop While bytesRead > 0
+            finished = Not cancelboolean
         Finally
             outStream.Close()
             ftpStream.Close()
 
             ftpResponse.Close()
+            If Not finished Then File.Delete(localFilePath)
         End Try
     End Sub
     Private Sub btncancel_Click(sender As Object, e As EventArgs) Handles btncancel.Click

@@ -70,6 +70,27 @@ Public Class UfiledownloadTests
     End Sub
 
     <Fact>
+    Public Sub CancellingDuringTheDownloadLeavesNoCutShortFile()
+        Ui.Run(Sub(folder)
+                   File.WriteAllText(Path.Combine(folder, "Newtonsoft.Json.dll"), "kept")
+                   Dim form = Global.ufiledownload.My.MyProject.Forms.ufiledownload
+                   Using timer As New Windows.Forms.Timer With {.Interval = 1}
+                       AddHandler timer.Tick, Sub()
+                                                  If form.lblfile.Text = "Telviro.exe" AndAlso form.lblvalue.Text <> "" Then
+                                                      timer.Stop()
+                                                      form.btncancel.PerformClick()
+                                                  End If
+                                              End Sub
+                       timer.Start()
+                       form.Show()
+                       Assert.True(Ui.PumpUntil(Function() form.IsDisposed))
+                   End Using
+                   ' Files that exist are not fetched again, so a cut-short one would stay for good.
+                   Assert.Equal({Path.Combine(folder, "Newtonsoft.Json.dll")}, Directory.GetFiles(folder, "*", SearchOption.AllDirectories))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AFolderThatCannotBeListedCancelsTheUpdateBeforeAnyFileIsWritten()
         ' "#" ends the path of an FTP address, so the server is asked for a folder it does not have.
         Dim unlisted = Path.Combine(Uposlab, "Reports", "Monthly", "C#")
