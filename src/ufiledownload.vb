@@ -348,7 +348,10 @@ Public Class ufiledownload
             Return
         End Try
         Dim parentfolder As String = lbldiv.Text
-        For Each item As ListViewItem In ListView2.Items
+        ' Each nested call refills ListView2, so this folder's subfolders are walked from a copy.
+        Dim folders(ListView2.Items.Count - 1) As ListViewItem
+        ListView2.Items.CopyTo(folders, 0)
+        For Each item As ListViewItem In folders
             If item.SubItems(1).Text = "<DIR>" Then
                 lbldiv.Text = If(parentfolder = "", "", parentfolder & "/") & item.SubItems(0).Text
                 downloadfile()

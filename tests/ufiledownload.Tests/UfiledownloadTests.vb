@@ -50,9 +50,9 @@ Public Class UfiledownloadTests
 
                        Dim rows = form.ListView1.Items.Cast(Of ListViewItem)().Select(Function(item) item.Text & "|" & item.SubItems(1).Text & "|" & item.SubItems(2).Text)
                        Dim telviroKb = CLng(New FileInfo(Path.Combine(Uposlab, "Telviro.exe")).Length / 1024)
-                       Assert.Equal({"Newtonsoft.Json.dll|0|", "Telviro.exe|" & telviroKb & "|", "readmeversoin.txt|0|", "update.exe|0|", "report.txt|0|Reports", "monthly sales.txt|0|Reports/Monthly"}, rows)
+                       Assert.Equal({"Newtonsoft.Json.dll|0|", "Telviro.exe|" & telviroKb & "|", "readmeversoin.txt|0|", "update.exe|0|", "a.txt|0|Images", "report.txt|0|Reports", "monthly sales.txt|0|Reports/Monthly"}, rows)
                        ' Newtonsoft.Json.dll is fetched at load; Telviro2.exe is already renamed to Telviro.exe.
-                       For Each pair In {({"Newtonsoft.Json.dll", "Newtonsoft.Json.dll"}), ({"Telviro.exe", "Telviro.exe"}), ({"update.exe", "update2.exe"}), ({"readmeversoin.txt", "readmeversoin.txt"}), ({Path.Combine("Reports", "report.txt"), Path.Combine("Reports", "report.txt")}), ({Path.Combine("Reports", "Monthly", "monthly sales.txt"), Path.Combine("Reports", "Monthly", "monthly sales.txt")})}
+                       For Each pair In {({"Newtonsoft.Json.dll", "Newtonsoft.Json.dll"}), ({"Telviro.exe", "Telviro.exe"}), ({"update.exe", "update2.exe"}), ({"readmeversoin.txt", "readmeversoin.txt"}), ({Path.Combine("Images", "a.txt"), Path.Combine("Images", "a.txt")}), ({Path.Combine("Reports", "report.txt"), Path.Combine("Reports", "report.txt")}), ({Path.Combine("Reports", "Monthly", "monthly sales.txt"), Path.Combine("Reports", "Monthly", "monthly sales.txt")})}
                            Assert.Equal(File.ReadAllBytes(Path.Combine(Uposlab, pair(0))), File.ReadAllBytes(Path.Combine(folder, pair(1))))
                        Next
                        Assert.Equal(100, form.prgbar.Value)
